@@ -24,6 +24,8 @@ Imports Microsoft.VisualStudio
 '
 ' After doing this, all you need to do is start debugging and click on the magnifying
 ' glass to access the visualizers.
+<Assembly: System.Diagnostics.DebuggerVisualizer(GetType(DBConnectionVisualizer), GetType(DebugeeObjectSource),
+    Target:=GetType(System.Data.Common.DbConnection), Description:="DB Connection Visualizer")>
 
 Public Class DBConnectionVisualizer
     Inherits DebuggerVisualizers.DialogDebuggerVisualizer
