@@ -5,7 +5,8 @@ Friend Class QueryForm
 
     Private mSource As IDBConnectionProxy
     ''' <summary>
-    ''' This stays Nothing until PopulateAutoCompleteList first loads it.
+    ''' This stays Nothing until PopulateAutoCompleteList first loads it; until then, queries
+    ''' that succeed are not remembered.
     ''' </summary>
     Private mRecentList As MRUList
 
@@ -23,7 +24,7 @@ Friend Class QueryForm
             ' For example, "1 row returned in 12.5ms:".
             MessageLabel.Text = String.Format("{0} {1} returned in {2}ms:", qr.ResultTable.Rows.Count, IIf(qr.ResultTable.Rows.Count = 1, "row", "rows"), qr.QueryTime.TotalMilliseconds)
             ' Only queries that succeed are remembered.
-            mRecentList.Add(QueryTextBox.Text)
+            If mRecentList IsNot Nothing Then mRecentList.Add(QueryTextBox.Text)
             PopulateAutoCompleteList()
         Else
             ResultGrid.DataSource = Nothing
