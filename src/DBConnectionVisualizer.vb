@@ -42,9 +42,7 @@ Public Class DBConnectionVisualizer
         ' Set up visualizer object map so it can actually be sent across the proxy
         mProvider = objectProvider
         
-        Dim control As QueryForm = New QueryForm(Me)
-        
-        windowService.ShowDialog(CType(control, Form))
+        windowService.ShowDialog(New QueryForm(Me))
 
     End Sub
 
@@ -76,8 +74,7 @@ Public Class DBConnectionVisualizer
         ' This UTF-8 encoding matches the default encoding of the StreamReader that decodes
         ' the text in GetStringFromStream.
         Dim bytes() As Byte = System.Text.Encoding.UTF8.GetBytes(input)
-        Dim stream = New IO.MemoryStream(bytes)
-        Return stream
+        Return New IO.MemoryStream(bytes)
 
     End Function
 
