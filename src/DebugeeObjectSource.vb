@@ -26,7 +26,6 @@ Friend Class DebugeeObjectSource
             command.CommandText = sql
 
             Using dr As DbDataReader = command.ExecuteReader()
-                Dim sw As Stopwatch = Stopwatch.StartNew()
                 Return ReadTable(dr)
             End Using
 
@@ -87,7 +86,7 @@ Friend Class DebugeeObjectSource
                     ' command.
                     Dim sw As Stopwatch = Stopwatch.StartNew()
                     Dim dt As DataTable = ExecuteSQL(DirectCast(target, DbConnection), mSQL)
-                    sw.[Stop]()
+                    sw.Stop()
 
                     result.ResultTable = dt
                     result.QueryTime = sw.Elapsed
