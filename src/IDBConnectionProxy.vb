@@ -3,7 +3,7 @@ Imports System.Data
 ''' <summary>
 ''' Represents an interface to a dynamically created database connection.
 ''' </summary>
-''' <remarks>This exists separately from IDBConnection because IDBConnection features methods that are not serializable.</remarks>
+''' <remarks>This exists separately from IDbConnection because IDbConnection features methods that are not serializable.</remarks>
 Friend Interface IDBConnectionProxy
 
     ReadOnly Property ConnectionString() As String
